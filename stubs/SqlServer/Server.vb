@@ -70,7 +70,8 @@ Public Class Server
         Do
             header = ReadExactly(stream, 8)
             type = header(0)
-            message.Write(ReadExactly(stream, header(2) * 256 + header(3) - 8), 0, header(2) * 256 + header(3) - 8)
+            Dim length = header(2) * 256 + header(3) - 8
+            message.Write(ReadExactly(stream, length), 0, length)
         Loop Until (header(1) And 1) = 1
         Return message.ToArray()
     End Function
