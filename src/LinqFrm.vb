@@ -53,8 +53,14 @@ Public Class LinqFrm
         ' Modifica dei dati con Linq e i metodi (singolo record)
 
         Dim row As TECHNETDataSet.PeopleRow
-        ' Single throws unless exactly one name contains "John", and Contains is case-sensitive.
-        row = myDS.People.Single(Function(x) (x.Name.Contains("John") = True))
+        ' Single throws unless exactly one name contains "John" (Contains is case-sensitive); the
+        ' user is then told and nothing is saved.
+        Try
+            row = myDS.People.Single(Function(x) (x.Name.Contains("John") = True))
+        Catch ex As InvalidOperationException
+            MessageBox.Show(ex.Message)
+            Return
+        End Try
         row.City = "New York"
         myTB.Update(myDS.People)
 

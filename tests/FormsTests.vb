@@ -67,14 +67,22 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub Button3ThrowsAndSavesNothingWhenTwoNamesContainJohn()
+    Public Sub Button3TellsAndSavesNothingWhenTwoNamesContainJohn()
         Dim people = Saved()
         Dim adapter As New TECHNETDataSetTableAdapters.PeopleTableAdapter
         people.Single(Function(p) p.ID = 2).Name = "Mario Johnson"
         adapter.Update(people)
-        Using form = OpenLinqFrm()
-            Assert.Throws(Of InvalidOperationException)(Sub() form.Button3.PerformClick())
+        Dim told = False
+        Using form = OpenLinqFrm(), closer As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+            ' The message box's modal loop runs this timer: close the box as a user would.
+            AddHandler closer.Tick, Sub()
+                                        Dim box = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Last()
+                                        told = box IsNot form
+                                        If told Then box.Close()
+                                    End Sub
+            form.Button3.PerformClick()
         End Using
+        Assert.True(told)
         Assert.DoesNotContain("New York", Saved().Select(Function(p) p.City))
     End Sub
 
